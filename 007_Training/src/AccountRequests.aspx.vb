@@ -1,0 +1,12 @@
+Imports System
+
+Namespace Training
+Public Class AccountRequests
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+End Class
+End Namespace

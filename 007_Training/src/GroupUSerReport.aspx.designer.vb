@@ -1,0 +1,7 @@
+Option Strict On
+Option Explicit On
+
+Namespace Training
+Partial Class GroupUSerReport
+End Class
+End Namespace

@@ -1,0 +1,11 @@
+Imports System.Web
+Imports System.Data.SqlClient
+Namespace Training
+''' <summary>
+''' Placeholder page with no controls and no code-behind logic.
+''' </summary>
+Class GroupUSerReport
+    Inherits System.Web.UI.Page
+
+End Class
+End Namespace

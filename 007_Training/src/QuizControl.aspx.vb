@@ -1,0 +1,28 @@
+Imports System.Data.SqlClient
+
+Namespace Training
+Partial Class QuizControl
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+    ''' <summary>
+    ''' Only these two entity strings are removed. Any other entity passes through unchanged.
+    ''' </summary>
+    Public Function CleanName(ByVal nm As String) As String
+        Dim newName As String = nm
+        newName = Replace(newName, "&trade;", "")
+        newName = Replace(newName, "&reg;", "")
+        Return newName
+    End Function
+
+    Public Function EditLink(ByVal qid As Integer, ByVal qnm As String) As String
+        Dim cleanedName As String = CleanName(qnm)
+        ' &amp; is the escaped separator because this string is written into an href attribute.
+        Dim editStr As String = "<a href=""AddEditQuizQuestions.aspx?qid=" & qid & "&amp;qnm=" & System.Web.HttpUtility.UrlEncode(cleanedName) & """>add/edit</a>"
+        Return editStr
+    End Function
+End Class
+End Namespace
