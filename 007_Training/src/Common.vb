@@ -2430,5 +2430,10 @@ Public Class Common
         Return vq
     End Function
 
+    'Readies typed text to travel in a query string.
+    Public Shared Function SpecialCharacters(ByVal str As String) As String
+        Return HttpUtility.UrlEncode(str)
+    End Function
+
 End Class
 End Namespace
