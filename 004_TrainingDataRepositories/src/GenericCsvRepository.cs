@@ -39,7 +39,7 @@ namespace Training.Data.Repositories
             var list = GetAll().ToList();
             // SingleOrDefault throws if two stored records share this Id.
             var entity = list.SingleOrDefault(t => t.Id == obj.Id);
-            if (entity != null) list.Remove(obj);
+            if (entity != null) list.Remove(entity);
             list.Add(obj);
             // The whole file is rewritten with the list, so one call persists every record.
             Save(list);

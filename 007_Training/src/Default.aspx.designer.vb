@@ -1,5 +1,9 @@
+Option Strict On
+Option Explicit On
+
+
 Namespace Training
-Partial Public Class _Default1
+Partial Public Class _Default
 
     '''<summary>
     '''form1 control.
@@ -11,6 +15,15 @@ Partial Public Class _Default1
     Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
 
     '''<summary>
+    '''ScriptManager1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents ScriptManager1 As Global.System.Web.UI.ScriptManager
+
+    '''<summary>
     '''LoginView1 control.
     '''</summary>
     '''<remarks>
@@ -18,14 +31,5 @@ Partial Public Class _Default1
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
     Protected WithEvents LoginView1 As Global.System.Web.UI.WebControls.LoginView
-
-    '''<summary>
-    '''LoginStatus1 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents LoginStatus1 As Global.System.Web.UI.WebControls.LoginStatus
 End Class
 End Namespace

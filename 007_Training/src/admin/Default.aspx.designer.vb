@@ -1,9 +1,5 @@
-Option Strict On
-Option Explicit On
-
-
 Namespace Training
-Partial Public Class _Default
+Partial Public Class _Default1
 
     '''<summary>
     '''form1 control.
@@ -15,15 +11,6 @@ Partial Public Class _Default
     Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
 
     '''<summary>
-    '''ScriptManager1 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents ScriptManager1 As Global.System.Web.UI.ScriptManager
-
-    '''<summary>
     '''LoginView1 control.
     '''</summary>
     '''<remarks>
@@ -31,5 +18,14 @@ Partial Public Class _Default
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
     Protected WithEvents LoginView1 As Global.System.Web.UI.WebControls.LoginView
+
+    '''<summary>
+    '''LoginStatus1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LoginStatus1 As Global.System.Web.UI.WebControls.LoginStatus
 End Class
 End Namespace
