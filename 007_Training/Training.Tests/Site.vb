@@ -1,20 +1,27 @@
 Imports System.IO
 Imports Microsoft.Data.Sqlite
 
-' Starts the site with 007_Training/site.sh once for all tests of the "site" collection and
-' stops it when they are done.
+' Starts the site with 007_Training/site.sh once for all tests of the "site" collection, unless
+' it is already running, and stops what it started when they are done.
 Public Class SiteFixture
     Implements IDisposable
 
     Public Shared ReadOnly Repo As String = FindRepo()
     Public Shared ReadOnly SiteRoot As String = Path.Combine(Repo, "007_Training", "src")
+    Private ReadOnly started As Boolean
 
     Public Sub New()
-        Run("start")
+        Try
+            Using c As New Sockets.TcpClient("127.0.0.1", 8080)
+            End Using
+        Catch ex As Sockets.SocketException
+            Run("start")
+            started = True
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Run("stop")
+        If started Then Run("stop")
     End Sub
 
     Private Shared Sub Run(ByVal verb As String)
