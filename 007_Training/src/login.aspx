@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="false" Inherits="System.Web.UI.Page" %>
+<%@ Page Language="C#" AutoEventWireup="false" ValidateRequest="false" Inherits="System.Web.UI.Page" %>
 <!DOCTYPE html>
 <html>
 <head runat="server"><title>Training - Login</title></head>

@@ -103,7 +103,7 @@ Public Class BulkUserUpload
                 Roles.AddUserToRole(login, "user")
                 Dim myID As MembershipUser = Membership.GetUser(login)
                 Dim myKey As String = myID.ProviderUserKey.ToString
-                If AddGroupUser(myKey, aFName, aLName, ddlGroups.SelectedValue, aAddr1, "", "", ddlState.SelectedValue, aCity, aZip, aEmail, "", 1) <> 0 Then
+                If AddGroupUser(myKey, aFName, aLName, ddlGroups.SelectedValue, "", aAddr1, aCity, ddlState.SelectedValue, aZip, "", aEmail, "", 1) <> 0 Then
                     Response.Write("ERROR creating group account for " & HttpUtility.HtmlEncode(login))
                     Exit Sub
                 End If
