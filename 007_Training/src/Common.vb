@@ -259,7 +259,7 @@ Public Class Common
                 aUserID = dr.Item("UserID")
                 groupid = dr.Item("GroupID")
                 groupname = dr.Item("GroupName")
-                grouplogo = dr.Item("GroupLogo")
+                grouplogo = If(IsDBNull(dr.Item("GroupLogo")), Nothing, dr.Item("GroupLogo"))
                 dr.Close()
             End If
 
