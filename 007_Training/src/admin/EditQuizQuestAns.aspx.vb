@@ -71,7 +71,7 @@ Public Class EditQuizQuestAns
     End Sub
 
     Private Sub btnComplete_Click(sender As Object, e As System.EventArgs) Handles btnComplete.Click
-        Response.Redirect("AddEditQuizQuestions.aspx?qid=" & Session.Item("qid") & "&qnm=" & Session.Item("qnm"))
+        Response.Redirect("AddEditQuizQuestions.aspx?qid=" & Session.Item("qid") & "&qnm=" & HttpUtility.UrlEncode(CStr(Session.Item("qnm"))))
     End Sub
 
     Private Sub btnContinue_Click(sender As Object, e As System.EventArgs) Handles btnContinue.Click

@@ -8,7 +8,7 @@ Public Class tester
 
         hypEnc.NavigateUrl = "Test2.aspx?data=" + Common.Encrypt(ustring)
 
-        Dim ref As String = System.Web.HttpContext.Current.Request.UrlReferrer.ToString()
+        Dim ref As String = Convert.ToString(System.Web.HttpContext.Current.Request.UrlReferrer)
         ref = Replace(ref, "http://", "")
         Dim vals As Array = Split(ref, "/")
         lblRef.Text = "You are with " & vals(0)
@@ -81,7 +81,7 @@ Public Class tester
         image.Save(Server.MapPath("/certs/" & imgName), System.Drawing.Imaging.ImageFormat.Jpeg)
 
         'Output the location link of the new image (with target to open in new window)
-        Response.Write("View the generated image <a target=""_blank"" href=""certs/" & imgName & """>here</a>")
+        Response.Write("View the generated image <a target=""_blank"" href=""/certs/" & imgName & """>here</a>")
     End Sub
 
 End Class
