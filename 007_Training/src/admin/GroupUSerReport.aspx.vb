@@ -4,7 +4,7 @@ Namespace Training
 ''' <summary>
 ''' Placeholder page with no controls and no code-behind logic.
 ''' </summary>
-Class GroupUSerReport
+Public Class GroupUSerReport
     Inherits System.Web.UI.Page
 
 End Class
