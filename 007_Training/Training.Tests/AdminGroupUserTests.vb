@@ -6,14 +6,6 @@ Public Class AdminGroupUserTests
     Private ReadOnly t As String = Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly admin As Browser = Browser.SignedIn("admin", "Admin#2026")
 
-    Private Shared Function F(ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i = 0 To kv.Length - 1 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
-    End Function
-
     ' Opens a list page and follows its link that starts with the given text.
     Private Sub Follow(ByVal list As String, ByVal link As String)
         admin.Get(list)

@@ -6,14 +6,6 @@ Public Class AdminQuizTests
     Private ReadOnly tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly b As Browser = Browser.SignedIn("admin", "Admin#2026")
 
-    Private Shared Function F(ParamArray kv() As Object) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i = 0 To kv.Length - 1 Step 2
-            d(CStr(kv(i))) = kv(i + 1).ToString()
-        Next
-        Return d
-    End Function
-
     ' Uploads: field name, then file name; the bytes don't matter to the pages.
     Private Shared Function Up(ParamArray kv() As String) As Dictionary(Of String, Tuple(Of String, Byte()))
         Dim d As New Dictionary(Of String, Tuple(Of String, Byte()))

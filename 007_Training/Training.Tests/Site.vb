@@ -63,6 +63,17 @@ Public Module Db
     End Function
 End Module
 
+Public Module Forms
+    ' Form fields from name, value pairs (a value of Nothing leaves the field out).
+    Public Function F(ParamArray kv() As Object) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i = 0 To kv.Length - 1 Step 2
+            d(CStr(kv(i))) = If(kv(i + 1) Is Nothing, Nothing, kv(i + 1).ToString())
+        Next
+        Return d
+    End Function
+End Module
+
 ' A browser: keeps cookies, follows redirects and posts forms back with their hidden state.
 Public Class Browser
     Public Const Root As String = "http://127.0.0.1:8080/"
