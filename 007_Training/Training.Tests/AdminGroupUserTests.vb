@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' The admin pages for groups, users, logins and account requests, clicked through as the administrator.
 <Collection("site")>
 Public Class AdminGroupUserTests

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' The admin pages for quizzes, questions, answers, modules and video files, and admin/Test.aspx.
 <Collection("site")>
 Public Class AdminQuizTests

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' admin/BulkUserUpload.aspx: a CSV of trainees (read back through the Text ODBC driver) becomes
 ' logins in role user in the chosen group, each told its password by mail.
 <Collection("site")>

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports Microsoft.Data.Sqlite
-
 ' Starts the site with 007_Training/site.sh once for all tests of the "site" collection, unless
 ' it is already running, and stops what it started when they are done.
 Public Class SiteFixture

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Security.Cryptography
-
 ' The trainee and group pages: Training, Quiz, RetakeQuiz, CertPrint, Video, CreateUserAccount,
 ' recoverPassword, ContactUs.
 <Collection("site")>
