@@ -212,7 +212,7 @@ Public Class AdminGroupUserTests
         admin.Post(F("tbPass", "Req#2026", "tbPConf", "Req#2026", "btnUpdate", "Create Login"))
         Assert.Contains("Account Creation was successful.", admin.Text())
         Assert.Equal(1L, Db.Scalar("SELECT Active FROM GroupUsers u JOIN Users m ON m.pId = u.MembershipID WHERE u.UserID = @p0 AND m.Username = @p1", uid, login))
-        Assert.Contains(Directory.GetFiles(Path.Combine(SiteFixture.SiteRoot, "mail"), "*.eml"), Function(m) File.ReadAllText(m).Contains("Login Name: " & login))
+        Assert.NotEmpty(Mails("Login Name: " & login))
         Assert.True(SignsIn(login, "Req#2026"))
     End Sub
 

@@ -132,16 +132,12 @@ Public Class AdminQuizTests
         b.Post(F("ddlModule", mid, "btnAssoc", "Attach to Module"))
         Assert.Contains("File has been Associated to Module", b.Text())
         Assert.True(File.Exists(Path.Combine(SiteFixture.SiteRoot, "video", "n" & tag & ".pdf")))
-        ' A trainee of a group on the module, straight in the database; the password is the admin's
-        ' (the same hash: the provider hashes without salt).
-        Dim login = "t" & tag, pid = Guid.NewGuid().ToByteArray()
-        Db.Scalar("INSERT INTO Users (pId, Username, ApplicationName, Email, Password, PasswordAnswer, IsApproved, IsLockedOut, LastActivityDate, LastPasswordChangedDate, CreationDate, LastLockedOutDate, FailedPasswordAttemptCount, FailedPasswordAttemptWindowStart, FailedPasswordAnswerAttemptCount, FailedPasswordAnswerAttemptWindowStart) " &
-                  "SELECT @p0, @p1, '/', @p1 || '@example.com', Password, '', 1, 0, CreationDate, CreationDate, CreationDate, CreationDate, 0, CreationDate, 0, CreationDate FROM Users WHERE Username = 'admin'", pid, login)
-        Db.Scalar("INSERT INTO UsersInRoles (Username, Rolename, ApplicationName) VALUES (@p0, 'user', '/')", login)
+        ' A trainee of a group on the module, straight in the database.
+        Dim login = "t" & tag, pid = Db.AddLogin(login, "Trainee#1", "user").ToByteArray()
         Dim gid = Db.Scalar("INSERT INTO Groups (GroupName) VALUES (@p0) RETURNING GroupID", "Group " & tag)
         Db.Scalar("INSERT INTO GroupModuleXRef (GroupID, ModuleID) VALUES (@p0, @p1)", gid, mid)
         Db.Scalar("INSERT INTO GroupUsers (MembershipID, FirstName, LastName, GroupID, Email, Active) VALUES (@p0, 'Tess', 'Trainee', @p1, @p2, 1)", pid, gid, login & "@example.com")
-        Dim t = Browser.SignedIn(login, "Admin#2026")
+        Dim t = Browser.SignedIn(login, "Trainee#1")
         Assert.EndsWith("/Training.aspx", t.Url.AbsolutePath)
         For Each s In {"Module " & tag, "Quiz " & tag, "Clip " & tag, "Handout " & tag}
             Assert.Contains(s, t.Text())

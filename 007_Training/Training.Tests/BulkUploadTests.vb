@@ -21,11 +21,6 @@ Public Class BulkUploadTests
         Return Db.Scalar("INSERT INTO Groups (GroupName) VALUES (@p0); SELECT last_insert_rowid()", "Bulk " & tag)
     End Function
 
-    ' The mails in the pickup folder whose text holds this.
-    Private Shared Function Mails(ByVal text As String) As String()
-        Return Directory.GetFiles(Path.Combine(SiteFixture.SiteRoot, "mail"), "*.eml").Select(Function(f) File.ReadAllText(f)).Where(Function(m) m.Contains(text)).ToArray()
-    End Function
-
     <Fact>
     Public Sub UploadedTraineesJoinTheGroupAndSignInWithTheMailedPassword()
         Dim gid = NewGroup()

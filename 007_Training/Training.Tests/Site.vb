@@ -41,7 +41,7 @@ Public Class SiteCollection
     Implements ICollectionFixture(Of SiteFixture)
 End Class
 
-' Straight access to the site's database file, for data no page of the site makes.
+' Straight access to the site's database file and mail folder, for data no page of the site makes.
 Public Module Db
     Public Function Open() As SqliteConnection
         Dim c As New SqliteConnection("Data Source=" & Path.Combine(SiteFixture.SiteRoot, "App_Data", "Training.db"))
@@ -57,6 +57,23 @@ Public Module Db
             Next
             Return cmd.ExecuteScalar()
         End Using
+    End Function
+
+    ' A membership login straight in the database, hashed as the provider hashes: HMAC-SHA1 keyed
+    ' with web.config's validationKey over the UTF-16LE password.
+    Public Function AddLogin(ByVal name As String, ByVal pwd As String, ByVal role As String) As Guid
+        Dim key = Convert.FromHexString(Regex.Match(File.ReadAllText(Path.Combine(SiteFixture.SiteRoot, "web.config")), "validationKey=""(\w+)""").Groups(1).Value)
+        Dim id = Guid.NewGuid(), d = "2026-01-01 00:00:00"
+        Scalar("INSERT INTO Users (pId, Username, ApplicationName, Email, Password, PasswordAnswer, IsApproved, IsLockedOut, LastActivityDate, LastPasswordChangedDate, CreationDate, LastLockedOutDate, FailedPasswordAttemptCount, FailedPasswordAttemptWindowStart, FailedPasswordAnswerAttemptCount, FailedPasswordAnswerAttemptWindowStart) " &
+               "VALUES (@p0, @p1, '/', @p2, @p3, '', 1, 0, @p4, @p4, @p4, @p4, 0, @p4, 0, @p4)",
+               id.ToByteArray(), name, name & "@example.com", Convert.ToBase64String(New HMACSHA1(key).ComputeHash(Text.Encoding.Unicode.GetBytes(pwd))), d)
+        Scalar("INSERT INTO UsersInRoles (Username, Rolename, ApplicationName) VALUES (@p0, @p1, '/')", name, role)
+        Return id
+    End Function
+
+    ' The mails in the site's pickup folder whose text holds this.
+    Public Function Mails(ByVal text As String) As String()
+        Return Directory.GetFiles(Path.Combine(SiteFixture.SiteRoot, "mail"), "*.eml").Select(Function(f) File.ReadAllText(f)).Where(Function(m) m.Contains(text)).ToArray()
     End Function
 End Module
 

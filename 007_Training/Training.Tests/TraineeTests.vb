@@ -4,18 +4,6 @@
 Public Class TraineeTests
     Private ReadOnly tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
 
-    ' A membership login straight in the database (group logins are made by admin pages), hashed
-    ' as the provider hashes: HMAC-SHA1 keyed with web.config's validationKey over UTF-16LE.
-    Private Shared Function AddLogin(ByVal name As String, ByVal pwd As String, ByVal role As String) As Guid
-        Dim key = Convert.FromHexString(Regex.Match(File.ReadAllText(Path.Combine(SiteFixture.SiteRoot, "web.config")), "validationKey=""(\w+)""").Groups(1).Value)
-        Dim id = Guid.NewGuid(), d = "2026-01-01 00:00:00"
-        Db.Scalar("INSERT INTO Users (pId, Username, ApplicationName, Email, Password, PasswordAnswer, IsApproved, IsLockedOut, LastActivityDate, LastPasswordChangedDate, CreationDate, LastLockedOutDate, FailedPasswordAttemptCount, FailedPasswordAttemptWindowStart, FailedPasswordAnswerAttemptCount, FailedPasswordAnswerAttemptWindowStart) " &
-                  "VALUES (@p0, @p1, '/', @p2, @p3, '', 1, 0, @p4, @p4, @p4, @p4, 0, @p4, 0, @p4)",
-                  id.ToByteArray(), name, name & "@example.com", Convert.ToBase64String(New HMACSHA1(key).ComputeHash(Text.Encoding.Unicode.GetBytes(pwd))), d)
-        Db.Scalar("INSERT INTO UsersInRoles (Username, Rolename, ApplicationName) VALUES (@p0, @p1, '/')", name, role)
-        Return id
-    End Function
-
     ' Group "Group <t>" with login "g<t>" and module "Module <t>" holding "Quiz <t>" of two questions
     ' ("Question 1 of <t>", ...), each with a right and a wrong answer. Returns {QuizID, QuestionID 1, right 1, wrong 1, QuestionID 2, right 2, wrong 2}.
     Private Shared Function AddGroupWithQuiz(ByVal t As String, Optional ByVal logo As String = Nothing, Optional ByVal certImage As String = Nothing) As String()
@@ -148,7 +136,7 @@ Public Class TraineeTests
         Assert.Contains("A new password has been sent", b.Text())
         Dim mail = ""
         For i = 1 To 20
-            mail = Directory.GetFiles(Path.Combine(SiteFixture.SiteRoot, "mail"), "*.eml").Select(Function(f) File.ReadAllText(f)).FirstOrDefault(Function(m) m.Contains("r" & tag & "@example.com"))
+            mail = Mails("r" & tag & "@example.com").FirstOrDefault()
             If mail IsNot Nothing Then Exit For
             Threading.Thread.Sleep(250)
         Next

@@ -1,12 +1,12 @@
 // Stand-in for the site's mail server ("smtphost"): Mono's SmtpClient ignores the pickup-directory
 // setting, so the site's mail comes here over SMTP and each message is written, as received, to a
-// .eml file. Usage: Smtp [port] <folder>, in either order (listens on 127.0.0.1, port 2525 unless given)
+// .eml file. Usage: Smtp <port> <folder> (listens on 127.0.0.1)
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
 
-var port = args.Where(a => a.All(char.IsDigit)).Select(int.Parse).DefaultIfEmpty(2525).First();
-var folder = Path.GetFullPath(args.FirstOrDefault(a => !a.All(char.IsDigit)) ?? "mail");
+var port = int.Parse(args[0]);
+var folder = Path.GetFullPath(args[1]);
 Directory.CreateDirectory(folder);
 var listener = new TcpListener(IPAddress.Loopback, port);
 listener.Start();
