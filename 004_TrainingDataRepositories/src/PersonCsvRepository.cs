@@ -1,6 +1,7 @@
 using System;
 using System.Linq;
 using Training.Domain;
+using Training.Domain.Exception;
 using Training.Domain.Repositories;
 
 namespace Training.Data.Repositories
@@ -11,6 +12,7 @@ namespace Training.Data.Repositories
         {
             // SingleOrDefault throws when more than one record has this tax number.
             var person = GetAll().SingleOrDefault(p => p.Vat == vat);
+            if (person == null) throw new ItemNotFoundException();
             Remove(person.Id);
         }
 

@@ -43,9 +43,8 @@ namespace Training.Domain
                 case Fields.Surname:
                     return Surname;
                 case Fields.Birthdate:
-                    // Fixed dd/MM/yyyy layout, while RefreshValue parses with the current culture,
-                    // so the round trip depends on the culture.
-                    return Birthdate.ToString("dd/MM/yyyy");
+                    // The current culture's short date, which RefreshValue parses back.
+                    return Birthdate.ToShortDateString();
                 case Fields.Salary:
                     return Salary.ToString();
                 default:

@@ -75,7 +75,7 @@ namespace Training.Presentation.Tests
 
         [Theory]
         [InlineData("1", "Maria", "Maria")]
-        [InlineData("3", "1991-01-02", "02/01/1991")]
+        [InlineData("3", "1991-01-02", "01/02/1991")]
         [InlineData("4", "2500.75", "2500.75")]
         public void EditFieldReplacesTheRecord(string field, string typed, string stored)
         {
@@ -131,6 +131,7 @@ namespace Training.Presentation.Tests
         public void RemoveOfUnknownIdThrows()
         {
             Assert.Throws<ItemNotFoundException>(() => new PersonCsvRepository().Remove(Guid.NewGuid()));
+            Assert.Throws<ItemNotFoundException>(() => new PersonCsvRepository().Remove("000"));
         }
     }
 }

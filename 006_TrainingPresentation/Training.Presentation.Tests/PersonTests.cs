@@ -29,5 +29,14 @@ namespace Training.Presentation.Tests
             Assert.Equal(new DateTime(1980, 1, 1), person.Birthdate);
             Assert.Equal(10m, person.Salary);
         }
+
+        [Fact]
+        public void ShownBirthdateReadsBackInAMonthFirstCulture()
+        {
+            System.Globalization.CultureInfo.CurrentCulture = new System.Globalization.CultureInfo("en-US");
+            var person = new Person { Birthdate = new DateTime(1991, 1, 13) };
+            person.RefreshValue(3, person.GetValueFieldToEdit(3));
+            Assert.Equal(new DateTime(1991, 1, 13), person.Birthdate);
+        }
     }
 }

@@ -23,10 +23,10 @@ Public Class AdminGroupUserTests
     End Function
 
     ' User "Ann U<t>" with login "u<t>" / User#2026 through AddUser.aspx.
-    Private Function AddUser(ByVal gid As Integer, Optional ByVal login As String = Nothing) As Integer
+    Private Function AddUser(ByVal gid As Integer, Optional ByVal login As String = Nothing, Optional ByVal state As String = "5") As Integer
         login = If(login, "u" & t)
         admin.Get("/admin/AddUser.aspx")
-        admin.Post(F("tbFname", "Ann", "tbLname", "U" & t, "tbComp", "Acme", "ddlState", "5", "tbZip", "12345", "tbPhone", "555-0100", "ddlGroup", gid.ToString(),
+        admin.Post(F("tbFname", "Ann", "tbLname", "U" & t, "tbComp", "Acme", "ddlState", state, "tbZip", "12345", "tbPhone", "555-0100", "ddlGroup", gid.ToString(),
                      "tbLogin", login, "tbPass", "User#2026", "tbPConf", "User#2026", "tbEmail", login & "@example.com", "tbEConf", login & "@example.com", "btnAddUser", "Add User"))
         Return CInt(If(Db.Scalar("SELECT UserID FROM GroupUsers WHERE LastName = @p0", "U" & t), 0))
     End Function
@@ -134,8 +134,9 @@ Public Class AdminGroupUserTests
 
     <Fact>
     Public Sub AddedUserIsFoundBySearchAndByGroup()
-        Dim gid = AddGroup(), uid = AddUser(gid)
+        Dim gid = AddGroup(), uid = AddUser(gid, state:="-1")
         Assert.Contains("Account Creation was successful.", admin.Text())
+        Assert.Equal(DBNull.Value, Db.Scalar("SELECT State FROM GroupUsers WHERE UserID = @p0", uid))
         Assert.Equal(1L, Db.Scalar("SELECT COUNT(*) FROM UsersInRoles WHERE Username = @p0 AND Rolename = 'user'", "u" & t))
         admin.Get("/admin/Users.aspx")
         admin.Post(F("tbUserSearch", "ann u" & t, "btnSearch", "Search"))
@@ -156,6 +157,9 @@ Public Class AdminGroupUserTests
         Assert.Equal("Fresno", CStr(Db.Scalar("SELECT City FROM GroupUsers WHERE UserID = @p0", uid)))
         Assert.Equal("e" & t & "@example.com", CStr(Db.Scalar("SELECT Email FROM Users WHERE Username = @p0", "u" & t)))
         admin.PostBack("cbPassword", "", F("cbPassword", "on"))
+        admin.Post(F("tbPass", "Odd#2026", "tbPConf", "Even#2026", "btnLoginInfo", "Update Login"))
+        Assert.Contains("There was a problem validating form fields.", admin.Element("lblLoginMsg"))
+        Assert.False(SignsIn("u" & t, "Odd#2026"))
         admin.Post(F("tbPass", "New#2026", "tbPConf", "New#2026", "btnLoginInfo", "Update Login"))
         Assert.Contains("Login Information has been updated.", admin.Text())
         Assert.True(SignsIn("u" & t, "New#2026"))

@@ -47,14 +47,15 @@ Public Class AdminQuizTests
         Dim qnm = "Quiz & " & tag
         Dim qid = Db.Scalar("INSERT INTO Quizzes (QuizName, PassPercentage) VALUES (@p0, 50) RETURNING QuizID", qnm)
         Dim qsid = Db.Scalar("INSERT INTO Questions (Question) VALUES (@p0) RETURNING QuestionID", "Which " & tag & "?")
+        Dim other = Db.Scalar("INSERT INTO Questions (Question) VALUES (@p0) RETURNING QuestionID", "Other " & tag & "?")
         Dim yes = Db.Scalar("INSERT INTO Answers (Answer) VALUES (@p0) RETURNING AnswerID", "Yes " & tag)
         Dim no = Db.Scalar("INSERT INTO Answers (Answer) VALUES (@p0) RETURNING AnswerID", "No " & tag)
         Dim xrefs = Function() Db.Scalar("SELECT group_concat(AnswerID || ':' || AnswerOrder || ':' || CorrectAnswer || ':' || QuestionOrder, ' ') FROM QuizQAXRef WHERE QuizID = @p0", qid)
         b.Get("/admin/QuizControl.aspx")
         Follow("AddEditQuizQuestions\.aspx\?qid=" & qid & "&amp;qnm=[^""]*")
         Follow("AddNewQuizQuestion\.aspx\?qid=[^""]*")
-        Follow("AddNewQuizQuestion\.aspx\?qsid=" & qsid)
-        b.Post(F("tbOrder", 4, "btnContinue", "Continue to answers"))
+        Follow("AddNewQuizQuestion\.aspx\?qsid=" & other)
+        b.Post(F("tbQuestion", qsid, "tbOrder", 4, "btnContinue", "Continue to answers"))
         Assert.Equal("Which " & tag & "?", b.Element("lblQuest"))
         b.Post(F("ddlAnswer", yes, "tbOrder", "x", "ddlCorrect", 1, "btnContinue", "Add Answer"))
         Assert.Contains("Answer Order MUST be numeric", b.Text())
@@ -76,6 +77,51 @@ Public Class AdminQuizTests
         b.Post(F("btnDelete", "Remove"))
         Assert.EndsWith("/QuizControl.aspx", b.Url.AbsolutePath)
         Assert.IsType(Of DBNull)(xrefs())
+    End Sub
+
+    <Fact>
+    Public Sub MarkupInQuizNamesAndImageNamesIsShownAsText()
+        Dim name = "Fish &amp; chips " & tag
+        b.Get("/admin/AddQuiz.aspx")
+        b.Post(F("tbQuizName", name, "tbPass", 70, "btnAdd", "Add Quiz"), Up("fuCert", "m" & tag & ".bmp"))
+        File.Delete(Path.Combine(SiteFixture.SiteRoot, "images", "m" & tag & ".bmp"))
+        Assert.Contains("Quiz - " & name & " - Added", b.Element("lblMsg"))
+        b.Get("/admin/AddNewQuizQuestion.aspx?qid=1&qnm=" & WebUtility.UrlEncode(name))
+        Assert.Equal(name, b.Element("lblQuiz"))
+        Db.Scalar("INSERT INTO Questions (Question, QuestionImage) VALUES ('Q', @p0)", "O'Neil " & tag & ".png")
+        b.Get("/admin/AddNewQuizQuestion.aspx")
+        Assert.Contains("full/O\u0027Neil " & tag & ".png'", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub EditQuizRefusesOtherFilesAndAPassThatIsNoNumber()
+        Dim qid = Db.Scalar("INSERT INTO Quizzes (QuizName, PassPercentage, CertificateImage) VALUES (@p0, 50, 'cert.bmp') RETURNING QuizID", "Quiz " & tag)
+        b.Get("/admin/EditQuiz.aspx?qid=" & qid & "&qn=Quiz+" & tag & "&pp=50&ci=cert.bmp")
+        b.Post(F("tbPass", "most", "btnUpdate", "Update Quiz"))
+        Assert.Contains("Validation failed. Update aborted.", b.Text())
+        b.PostBack("cbImage", "", F("cbImage", "on"))
+        b.Post(F("tbPass", 60, "btnUpdate", "Update Quiz"), Up("fuCert", "x" & tag & ".txt"))
+        Assert.Contains("Wrong Image Type. bmp only.", b.Text())
+        Assert.False(File.Exists(Path.Combine(SiteFixture.SiteRoot, "images", "x" & tag & ".txt")))
+    End Sub
+
+    <Fact>
+    Public Sub UploadsOverAnEarlierFileOfTheSameNameAreRefused()
+        For i = 1 To 2
+            b.Get("/admin/AddFileForm.aspx")
+            b.Post(F("tbCname", "Video " & tag, "tbDesc", "Clip " & tag, "btnAddFile", "Upload"), Up("FileUpload1", "s" & tag & ".wmv"))
+        Next
+        Assert.Contains("A file with this name already exists. Upload aborted.", b.Text())
+        For i = 1 To 2
+            b.Get("/admin/AddNewQuestion.aspx")
+            b.PostBack("cbImages", "", F("cbImages", "on"))
+            b.Post(F("tbQuestion", "Question " & tag, "ddlPlacement", 1, "btnAdd", "Add Question"), Up("fuImage", "s" & tag & ".png", "fuThumb", "t" & tag & ".png"))
+        Next
+        Assert.Contains("An image with this name already exists. Upload aborted.", b.Text())
+        Assert.Equal(2L, Db.Scalar("SELECT (SELECT COUNT(*) FROM Videos WHERE VideoName = @p0) + (SELECT COUNT(*) FROM Questions WHERE Question = @p1)", "Video " & tag, "Question " & tag))
+        For Each upload In Directory.GetFiles(SiteFixture.SiteRoot, "?" & tag & ".*", SearchOption.AllDirectories)
+            File.Delete(upload)
+        Next
     End Sub
 
     <Fact>

@@ -11,6 +11,13 @@ Public Class SiteTests
     End Sub
 
     <Fact>
+    Public Sub EveryAnswerCarriesTheCompactPrivacyPolicy()
+        Using c As New HttpClient()
+            Assert.Equal("CP=""IDC DSP COR ADM DEVi TAIi PSA PSD IVAi IVDi CONi HIS OUR IND CNT""", c.GetAsync(Browser.Root & "login.aspx").Result.Headers.GetValues("p3p").Single())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WrongPasswordStaysOnTheLoginPage()
         Dim b As New Browser()
         b.LogIn("admin", "not-the-password")

@@ -25,9 +25,10 @@ Public Class TraineeTests
         Return r.ToArray()
     End Function
 
-    ' The group login "g<t>" signs in (Default sends it to CreateUserAccount) and creates login "t<t>".
-    Private Shared Function CreateTrainee(ByVal t As String) As Browser
+    ' The group login "g<t>" signs in (Default sends it to CreateUserAccount, or to the given address) and creates login "t<t>".
+    Private Shared Function CreateTrainee(ByVal t As String, Optional ByVal page As String = Nothing) As Browser
         Dim b = Browser.SignedIn("g" & t, "Group#2026"), login = "t" & t
+        If page IsNot Nothing Then b.Get(page)
         b.Post(New Dictionary(Of String, String) From {{"tbFname", "Tess"}, {"tbLname", "Trainee"}, {"tbComp", "Acme"}, {"ddlState", "5"}, {"tbZip", "12345"},
                {"tbPhone", "555-0101"}, {"tbLogin", login}, {"tbPass", "Trainee#1"}, {"tbPConf", "Trainee#1"}, {"tbEmail", login & "@example.com"},
                {"tbEConf", login & "@example.com"}, {"btnCreateLogin", "Create Login"}})
@@ -50,6 +51,14 @@ Public Class TraineeTests
         Assert.EndsWith("/CreateUserAccount.aspx", b.Url.AbsolutePath)
         Assert.Contains("Your individual account is now active", b.Text())
         Assert.EndsWith("/Training.aspx", Browser.SignedIn("t" & tag, "Trainee#1").Url.AbsolutePath)
+    End Sub
+
+    <Fact>
+    Public Sub GroupCreatesTraineesOnlyInItsOwnGroup()
+        AddGroupWithQuiz(tag)
+        Dim other = Db.Scalar("INSERT INTO Groups (GroupName) VALUES (@p0) RETURNING GroupID", "Other " & tag)
+        CreateTrainee(tag, "/CreateUserAccount.aspx?gid=" & other.ToString())
+        Assert.Equal("Group " & tag, CStr(Db.Scalar("SELECT g.GroupName FROM GroupUsers u JOIN Groups g ON g.GroupID = u.GroupID WHERE u.Email = @p0", "t" & tag & "@example.com")))
     End Sub
 
     <Fact>

@@ -16,11 +16,11 @@ Namespace Training
 Public Class Common
 
     'External Login User Variables
-    Public Shared membershipid, firstname, lastname, groupid, address, city, state, zipcode, phone, email, company, groupname, sitecode, grouplogo As String
-    Public Shared createddate As DateTime
+    <ThreadStatic> Public Shared membershipid, firstname, lastname, groupid, address, city, state, zipcode, phone, email, company, groupname, sitecode, grouplogo As String
+    <ThreadStatic> Public Shared createddate As DateTime
     'Internal User ID for system users
-    Public Shared aUserID As Integer
-    Public Shared stateid, active As Integer
+    <ThreadStatic> Public Shared aUserID As Integer
+    <ThreadStatic> Public Shared stateid, active As Integer
 
     'Declare the logger.
     Public Shared ReadOnly log As log4net.ILog = log4net.LogManager.GetLogger("GarreRioLogger")
@@ -85,7 +85,7 @@ Public Class Common
             Return encoding.GetString(ms.ToArray())
 
         Catch e As Exception
-            Return e.Message
+            Return String.Empty
         End Try
 
     End Function
@@ -114,16 +114,17 @@ Public Class Common
             Return Convert.ToBase64String(ms.ToArray())
 
         Catch e As Exception
-            Return e.Message
+            Return String.Empty
         End Try
 
     End Function
 
     Public Shared Function CheckDomain() As Boolean
 
+        If HttpContext.Current.Request.UrlReferrer Is Nothing Then Return False
         Dim url As String = HttpContext.Current.Request.UrlReferrer.ToString
 
-        url = Replace(url, "http://", "")
+        url = Replace(Replace(url, "https://", ""), "http://", "")
 
         Dim refs() As String = Split(url, "/")
 
@@ -490,7 +491,7 @@ Public Class Common
         Else
             command.Parameters.Add("@City", SqlDbType.NVarChar, 50).Value = cty
         End If
-        If IsNothing(ste) = True Then
+        If ste = -1 Then
             command.Parameters.Add("@State", SqlDbType.Int).Value = DBNull.Value
         Else
             command.Parameters.Add("@State", SqlDbType.Int).Value = ste
@@ -616,7 +617,7 @@ Public Class Common
                 End If
 
                 email = dr.Item("Email")
-                company = dr.Item("CompanyName")
+                company = If(IsDBNull(dr.Item("CompanyName")), String.Empty, dr.Item("CompanyName"))
 
                 createddate = dr.Item("CreatedDate")
                 dr.Close()
@@ -1278,7 +1279,7 @@ Public Class Common
             err = command.ExecuteScalar
         Catch ex As Exception
             log.Error("ERROR * " & ex.ToString())
-            err = 0
+            err = 1
         Finally
             connection.Close()
             command.Dispose()
@@ -2359,7 +2360,10 @@ Public Class Common
             objImage.Save(HttpContext.Current.Server.MapPath("certs/" & fname), ImageFormat.Jpeg)
         Catch ex As Exception
             log.Error("ERROR * " & ex.ToString())
+            fname = String.Empty
         End Try
+        objGraphicImage.Dispose()
+        objImage.Dispose()
 
         Return fname
 
@@ -2371,8 +2375,10 @@ Public Class Common
         Dim document As New Document(rectangle)
         Dim path As String = HttpContext.Current.Server.MapPath("certs/")
         Dim fileName As String = uid & "_" & qid & "_cert.pdf"
+        Dim stream As FileStream = Nothing
         Try
-            PdfWriter.GetInstance(document, New FileStream(path & fileName, FileMode.Create))
+            stream = New FileStream(path & fileName, FileMode.Create)
+            PdfWriter.GetInstance(document, stream)
             document.Open()
             Dim image As iTextSharp.text.Image = iTextSharp.text.Image.GetInstance(path & cImage)
             document.Add(image)
@@ -2380,6 +2386,8 @@ Public Class Common
             fileName = uid & "_" & qid & "_cert.pdf"
         Catch ex As Exception
             log.Error("ERROR * " & ex.ToString())
+            If stream IsNot Nothing Then stream.Close()
+            fileName = String.Empty
         End Try
 
         Return fileName

@@ -8,8 +8,8 @@ Public Class CreateUserAccount
     Dim gid As Integer
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        If Not IsNothing(Request.QueryString("gid")) Then
-            gid = Request.QueryString("gid")
+        If Not IsNothing(Request.QueryString("gid")) And User.IsInRole("group") Then
+            gid = Common.GetGroupIDByUserID(Membership.GetUser.ProviderUserKey.ToString)
         Else
             Response.Redirect("Login.aspx")
         End If
@@ -27,6 +27,7 @@ Public Class CreateUserAccount
 
     Private Function CreateUser() As String
         Dim msg As String = Common.AddGroupLogin(tbLogin.Text, tbPass.Text, tbEmail.Text)
+        If Membership.GetUser(tbLogin.Text) Is Nothing Then Return msg
         Roles.AddUserToRole(tbLogin.Text, "user")
         'get the new login's provider key
         Dim user As MembershipUser = Membership.GetUser(tbLogin.Text)

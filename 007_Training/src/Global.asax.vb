@@ -26,7 +26,7 @@ Public Class Global_asax
 
     Sub Application_BeginRequest(sender As Object, e As EventArgs)
         'fix ie9 cookie issue
-        Dim pref As String = "CP=\""IDC DSP COR ADM DEVi TAIi PSA PSD IVAi IVDi CONi HIS OUR IND CNT\"""
+        Dim pref As String = "CP=""IDC DSP COR ADM DEVi TAIi PSA PSD IVAi IVDi CONi HIS OUR IND CNT"""
         HttpContext.Current.Response.AddHeader("p3p", pref)
 
     End Sub

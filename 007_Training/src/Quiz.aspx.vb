@@ -128,15 +128,17 @@ Partial Public Class Quiz
         If img Is DBNull.Value Then
             Return String.Empty
         End If
+        Dim full As String = HttpUtility.HtmlAttributeEncode(HttpUtility.JavaScriptStringEncode(img))
+        img = HttpUtility.HtmlAttributeEncode(img)
         If pos Is DBNull.Value Then
             'return a default
-            Return "<a href=""javascript:void(0);"" onclick=""window.open('images/quizzes/full/" & img & "','_blank','menubar=0,location=0,scrollbars=1,resizable=1,width=350,height=480')""><img src=""images/quizzes/thumb/" & img & """ alt=""click image for larger view"" class=""imgTop"" /></a><br/>"
+            Return "<a href=""javascript:void(0);"" onclick=""window.open('images/quizzes/full/" & full & "','_blank','menubar=0,location=0,scrollbars=1,resizable=1,width=350,height=480')""><img src=""images/quizzes/thumb/" & img & """ alt=""click image for larger view"" class=""imgTop"" /></a><br/>"
         End If
 
         If (pos = 0) Then
-            Return "<a href=""javascript:void(0);"" onclick=""window.open('images/quizzes/full/" & img & "','_blank','menubar=0,location=0,scrollbars=1,resizable=1,width=350,height=480')""><img src=""images/quizzes/thumb/" & img & """ alt=""click image for larger view"" class=""imgRight"" /></a>"
+            Return "<a href=""javascript:void(0);"" onclick=""window.open('images/quizzes/full/" & full & "','_blank','menubar=0,location=0,scrollbars=1,resizable=1,width=350,height=480')""><img src=""images/quizzes/thumb/" & img & """ alt=""click image for larger view"" class=""imgRight"" /></a>"
         Else
-            Return "<a href=""javascript:void(0);"" onclick=""window.open('images/quizzes/full/" & img & "','_blank','menubar=0,location=0,scrollbars=1,resizable=1,width=350,height=480')""><img src=""images/quizzes/thumb/" & img & """ alt=""click image for larger view"" class=""imgTop"" /></a><br />"
+            Return "<a href=""javascript:void(0);"" onclick=""window.open('images/quizzes/full/" & full & "','_blank','menubar=0,location=0,scrollbars=1,resizable=1,width=350,height=480')""><img src=""images/quizzes/thumb/" & img & """ alt=""click image for larger view"" class=""imgTop"" /></a><br />"
         End If
 
     End Function

@@ -59,17 +59,17 @@ Public Class Training
                     iQuizData &= "* <i>" & dr("QuizName") & "</i> " & _
                     "<img src=""images/quizComplete.gif"" alt=""complete"" border=""0"" /> " & _
                     "<a href=""CertPrint.aspx?data=" & Server.UrlEncode(Common.Encrypt(strQuizChecks)) & """ target=""_blank""><img src=""images/printCert.gif"" alt=""print certificate"" border=""0"" /></a>" & _
-                    "<a href=""RetakeQuiz.aspx?qid=" & dr("QuizID") & "&qnm=" & dr("QuizName") & """><img src=""images/retake.gif"" alt=""retake"" border=""0"" /></a>" & _
+                    "<a href=""RetakeQuiz.aspx?qid=" & dr("QuizID") & "&qnm=" & Server.UrlEncode(dr("QuizName")) & """><img src=""images/retake.gif"" alt=""retake"" border=""0"" /></a>" & _
                     "<br />"
                 Else 'student did not pass quiz, then show redo link
                     iQuizData &= "* <i>" & dr("QuizName") & "</i> " & _
-                    "<a href=""RetakeQuiz.aspx?qid=" & dr("QuizID") & "&qnm=" & dr("QuizName") & """><img src=""images/reload.gif"" alt=""retake"" border=""0"" /></a>" & _
+                    "<a href=""RetakeQuiz.aspx?qid=" & dr("QuizID") & "&qnm=" & Server.UrlEncode(dr("QuizName")) & """><img src=""images/reload.gif"" alt=""retake"" border=""0"" /></a>" & _
                     "<br />"
                 End If
 
 
             Else 'if quiz uncompleted, then no print link
-                iQuizData &= "* <a href=""Quiz.aspx?qid=" & dr("QuizID") & "&qnm=" & dr("QuizName") & """>" & dr("QuizName") & "</a>" & _
+                iQuizData &= "* <a href=""Quiz.aspx?qid=" & dr("QuizID") & "&qnm=" & Server.UrlEncode(dr("QuizName")) & """>" & dr("QuizName") & "</a>" & _
                 "<br />"
             End If
         Next

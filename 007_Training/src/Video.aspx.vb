@@ -16,7 +16,7 @@ Public Class Video
 
     Private Sub SetVideoInfo(ByVal vif As Integer)
         Dim dt As DataTable = Common.GetVideoInfo(vif)
-        Dim iType As String = ".wmv"
+        Dim iType As String = String.Empty
         For Each dr As DataRow In dt.Rows
             iType = CStr(dr("Format"))
             fNameWExt = dr("FilePath")  'Set public filename with extension

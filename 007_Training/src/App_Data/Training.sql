@@ -313,7 +313,7 @@ UPDATE Groups SET GroupLogo = @GroupLogo WHERE GroupID = @GroupID;
 GO
 CREATE PROCEDURE proc_AddGroupUser (@MembershipID, @FirstName, @LastName, @GroupID, @CompanyName, @Address, @City, @State, @Zip, @Phone, @Email, @Active, @SiteCode, @iError OUTPUT) AS
 INSERT INTO GroupUsers (MembershipID, FirstName, LastName, GroupID, CompanyName, Address, City, State, Zip, Phone, Email, SiteCode, Active, CreatedDate)
-VALUES (@MembershipID, @FirstName, @LastName, @GroupID, @CompanyName, @Address, @City, NULLIF(@State, -1), @Zip, @Phone, @Email, @SiteCode, @Active, datetime('now', 'localtime'));
+VALUES (@MembershipID, @FirstName, @LastName, @GroupID, @CompanyName, @Address, @City, @State, @Zip, @Phone, @Email, @SiteCode, @Active, datetime('now', 'localtime'));
 SET @iError = CASE WHEN changes() = 1 THEN 0 ELSE 1 END;
 SELECT @iError AS iError;
 GO

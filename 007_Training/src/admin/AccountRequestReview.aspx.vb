@@ -46,7 +46,7 @@ Public Class AccountRequestReview
                 lblAlert.Text = CheckItems()
             Else
                 lblAlert.Text = UpdateUser(uid)
-                If rblActive.SelectedValue = 1 Then
+                If rblActive.SelectedValue = 1 And lblAlert.Text = "Account Creation was successful." Then
                     Common.SendEmail(tbEmail.Text, "Training Account", "Your Training account is active.<br />Login Name: " & tbLogin.Text & "<br />Password: " & tbPass.Text)
                 End If
             End If
@@ -73,6 +73,7 @@ Public Class AccountRequestReview
         Dim u As MembershipUser
         Dim newKey As String
         errorString = Common.AddGroupLogin(Me.tbLogin.Text, CStr(Me.tbPass.Text), tbEmail.Text)  'Add user to membership and create stored procedure to add to user table and create Login entry in Members table
+        If Membership.GetUser(tbLogin.Text) Is Nothing Then Return errorString
         Roles.AddUserToRole(tbLogin.Text, "user")   'Add user to a root level role
         u = Membership.GetUser(tbLogin.Text)
         newKey = u.ProviderUserKey.ToString()       'Get the users System Key

@@ -31,7 +31,7 @@ Public Class AddEditQuizQuestions
         If inm Is DBNull.Value Then
             img = String.Empty
         Else
-            img = "<a href=" & Chr(34) & "javascript:void(0);" & Chr(34) & " onclick=""window.open('../images/quizzes/full/" & inm & "','_blank','width=500,height=600,menubar=0,location=0,resizable=0,scrollbars=0');"">view</a>"
+            img = "<a href=" & Chr(34) & "javascript:void(0);" & Chr(34) & " onclick=""window.open('../images/quizzes/full/" & System.Web.HttpUtility.HtmlAttributeEncode(System.Web.HttpUtility.JavaScriptStringEncode(Convert.ToString(inm))) & "','_blank','width=500,height=600,menubar=0,location=0,resizable=0,scrollbars=0');"">view</a>"
         End If
         Return img
     End Function

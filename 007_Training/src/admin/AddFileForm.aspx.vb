@@ -23,7 +23,7 @@ Public Class AddFileForm
         Dim fn As String
 
         Try
-            ft = Right(inm, 4)
+            ft = LCase(Right(inm, 4))
 
             Select Case ft
                 Case ".pdf"
@@ -37,6 +37,10 @@ Public Class AddFileForm
                     Exit Sub
             End Select
 
+            If System.IO.File.Exists(fpt & "\" & System.IO.Path.GetFileName(inm.ToString)) Then
+                lblReturn.Text = "A file with this name already exists. Upload aborted."
+                Exit Sub
+            End If
             'Here we try to upload the file to the server filepath
             FileUpload1.PostedFile.SaveAs(fpt & "\" & System.IO.Path.GetFileName(inm.ToString))
 

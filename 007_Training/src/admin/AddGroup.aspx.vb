@@ -62,6 +62,7 @@ Public Class AddGroup
             logoFile = String.Empty
         End If
         strResponse = Common.AddGroupLogin(tbLogin.Text, tbPass.Text, tbEmail.Text)
+        If System.Web.Security.Membership.GetUser(tbLogin.Text) Is Nothing Then Return strResponse
         System.Web.Security.Roles.AddUserToRole(tbLogin.Text, "group")
 
         Dim dbResponse As Integer

@@ -44,13 +44,13 @@ Public Class AddNewQuestion
 
         Try
             'Set file extension
-            strFileExt = Right(strFileName, 4)
+            strFileExt = LCase(Path.GetExtension(strFileName))
             strImgName = Path.GetFileName(strFileName.ToString())
 
             Select Case strFileExt
                 Case ".gif"
                     strFileExt = ".gif"
-                Case ".jpg"
+                Case ".jpg", ".jpeg"
                     strFileExt = ".jpg"
                 Case ".png"
                     strFileExt = ".png"
@@ -59,6 +59,10 @@ Public Class AddNewQuestion
                     Exit Sub
             End Select
 
+            If File.Exists(strSvPath & "\" & strImgName) Then
+                lblMsg.Text = "An image with this name already exists. Upload aborted."
+                Exit Sub
+            End If
             fuImage.PostedFile.SaveAs(strSvPath & "\" & strImgName)
             blnFileOK = True
 
@@ -83,12 +87,12 @@ Public Class AddNewQuestion
         strSvPath = Server.MapPath("../images/quizzes/thumb")
 
         Try
-            strFileExt = Right(strFileName, 4)
+            strFileExt = LCase(Path.GetExtension(strFileName))
             strImgName = Path.GetFileName(strFileName.ToString())
             Select Case strFileExt
                 Case ".gif"
                     strFileExt = ".gif"
-                Case ".jpg"
+                Case ".jpg", ".jpeg"
                     strFileExt = ".jpg"
                 Case ".png"
                     strFileExt = ".png"
@@ -97,6 +101,10 @@ Public Class AddNewQuestion
                     Exit Sub
             End Select
 
+            If File.Exists(strSvPath & "\" & strImgName) Then
+                lblMsg.Text = "An image with this name already exists. Upload aborted."
+                Exit Sub
+            End If
             fuThumb.PostedFile.SaveAs(strSvPath & "\" & strImgName)
 
             blnFileOK = True
@@ -126,7 +134,7 @@ Public Class AddNewQuestion
                     lblMsg.Text = "An error occured, question has NOT been inserted."
                 End If
             Else
-                lblMsg.Text = "An upload issue occured, insert was not successful."
+                lblMsg.Text &= " An upload issue occured, insert was not successful."
             End If
         Else
             If Common.AddNewQuestionData(strQuestion, "", 9) = 0 Then

@@ -9,14 +9,14 @@ Public Class AddNewQuizQuestion
             Else
                 Session("qid") = Request.QueryString("qid")
                 Session("qnm") = Request.QueryString("qnm")
-                lblQuiz.Text = Session("qnm").ToString
+                lblQuiz.Text = Server.HtmlEncode(Session("qnm").ToString)
             End If
-        Else
+        ElseIf Not IsPostBack Then
             If IsNothing(Request.QueryString("qsid")) Then
                 Session("qst") = String.Empty
             Else
                 tbQuestion.Text = Request.QueryString("qsid")
-                lblQuiz.Text = Session("qnm").ToString
+                lblQuiz.Text = Server.HtmlEncode(Session("qnm").ToString)
             End If
         End If
     End Sub
@@ -26,7 +26,7 @@ Public Class AddNewQuizQuestion
         If inm Is System.DBNull.Value Then
             strHTML = String.Empty
         Else
-            strHTML = "<a href=""javascript:void(0);"" onclick=""window.open('../images/quizzes/full/" & inm & "','_blank','width=500,height=600,menubar=0,location=0,resizable=0,scrollbars=0');"">view</a>"
+            strHTML = "<a href=""javascript:void(0);"" onclick=""window.open('../images/quizzes/full/" & System.Web.HttpUtility.HtmlAttributeEncode(System.Web.HttpUtility.JavaScriptStringEncode(Convert.ToString(inm))) & "','_blank','width=500,height=600,menubar=0,location=0,resizable=0,scrollbars=0');"">view</a>"
         End If
         Return strHTML
     End Function

@@ -17,7 +17,7 @@ Public Class AddQuiz
 
         Try
             Dim fFileName = System.IO.Path.GetFileName(fn.ToString)
-            Dim fileExt As String = Microsoft.VisualBasic.Right(fFileName, 4)
+            Dim fileExt As String = LCase(Microsoft.VisualBasic.Right(fFileName, 4))
 
             Select Case fileExt
                 Case ".bmp" : fileExt = ".bmp"
@@ -26,13 +26,17 @@ Public Class AddQuiz
                     Exit Sub
             End Select
 
+            If System.IO.File.Exists(uploadFolder & "\" & fFileName) Then
+                lblMsg.Text = "A file with this name already exists. Upload aborted."
+                Exit Sub
+            End If
             Me.fuCert.PostedFile.SaveAs(uploadFolder & "\" & fFileName)
             blnFileOK = True
 
             If blnFileOK Then
 
                 If Common.AddNewQuiz(tbQuizName.Text, tbPass.Text, fFileName) = 0 Then
-                    lblMsg.Text = "Quiz - " & tbQuizName.Text & " - Added, " & "Image Uploaded<br />" & "File Name: " & fn & "<br />" & "File Type: " & t & "<br />" & "File Size: " & fs
+                    lblMsg.Text = "Quiz - " & Server.HtmlEncode(tbQuizName.Text) & " - Added, " & "Image Uploaded<br />" & "File Name: " & Server.HtmlEncode(fn) & "<br />" & "File Type: " & Server.HtmlEncode(t) & "<br />" & "File Size: " & fs
                 Else
                     lblMsg.Text = "Error inserting data."
                 End If

@@ -49,6 +49,7 @@ Public Partial Class AddUser
         Dim UserGUID As String
         Dim MemberShipInfo As MembershipUser
         Status = Common.AddGroupLogin(tbLogin.Text, tbPass.Text, tbEmail.Text)
+        If Membership.GetUser(tbLogin.Text) Is Nothing Then Return Status
         'add user to role (user)
         Roles.AddUserToRole(tbLogin.Text, "user")
         'get GUID

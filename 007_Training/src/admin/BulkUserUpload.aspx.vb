@@ -105,7 +105,8 @@ Public Class BulkUserUpload
                 Dim myKey As String = myID.ProviderUserKey.ToString
                 If AddGroupUser(myKey, aFName, aLName, ddlGroups.SelectedValue, "", aAddr1, aCity, ddlState.SelectedValue, aZip, "", aEmail, "", 1) <> 0 Then
                     Response.Write("ERROR creating group account for " & HttpUtility.HtmlEncode(login))
-                    Exit Sub
+                    Membership.DeleteUser(login)
+                    Continue For
                 End If
 
                 message = "Your Training account is now active.<br />Your login name is: " & login & "<br />Your login password is: " & Pwd & "<br />Contact you@yourdomain.com if you experience problems logging in."

@@ -172,7 +172,7 @@ Public Class EditGroup
 
             If Len(CheckEmail()) <> 0 Then
 
-                lblReturn.Text = CheckEmail()
+                lblReturn.Text &= CheckEmail()
 
             Else
 

@@ -116,6 +116,10 @@ Public Class EditGroupUser
     End Sub
 
     Private Sub btnLoginInfo_Click(sender As Object, e As EventArgs) Handles btnLoginInfo.Click
+        If Not Page.IsValid Then
+            lblLoginMsg.Text = "There was a problem validating form fields. Please try again."
+            Exit Sub
+        End If
         Dim mUser As MembershipUser = Membership.GetUser(GetUserLogin(uid))
 
         If cbPassword.Checked Then

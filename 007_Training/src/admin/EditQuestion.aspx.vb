@@ -76,11 +76,11 @@ Public Class EditQuestion
 
         Try
             fName = Path.GetFileName(sFullName.ToString)
-            fExt = Right$(fName, 4)
+            fExt = LCase(Path.GetExtension(fName))
             Select Case fExt
                 Case ".gif"
                     fExt = ".gif"
-                Case ".jpg"
+                Case ".jpg", ".jpeg"
                     fExt = ".jpg"
                 Case ".png"
                     fExt = ".png"
@@ -116,12 +116,12 @@ Public Class EditQuestion
 
         Try
             fName = Path.GetFileName(sFullName.ToString)
-            fExt = Right$(fName, 4)
+            fExt = LCase(Path.GetExtension(fName))
 
             Select Case fExt
                 Case ".gif"
                     fExt = ".gif"
-                Case ".jpg"
+                Case ".jpg", ".jpeg"
                     fExt = ".jpg"
                 Case ".png"
                     fExt = ".png"

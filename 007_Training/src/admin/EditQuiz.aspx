@@ -10,7 +10,8 @@
         <p>Quiz name: <asp:TextBox ID="tbQuizName" runat="server" MaxLength="120" Columns="50" />
             <asp:RequiredFieldValidator ID="rfQuizName" runat="server" ControlToValidate="tbQuizName" ErrorMessage="Quiz name is required." Display="Dynamic" /></p>
         <p>Pass percentage: <asp:TextBox ID="tbPass" runat="server" MaxLength="3" Columns="4" />
-            <asp:RequiredFieldValidator ID="rfPass" runat="server" ControlToValidate="tbPass" ErrorMessage="Pass percentage is required." Display="Dynamic" /></p>
+            <asp:RequiredFieldValidator ID="rfPass" runat="server" ControlToValidate="tbPass" ErrorMessage="Pass percentage is required." Display="Dynamic" />
+            <asp:CompareValidator ID="cvPass" runat="server" ControlToValidate="tbPass" Operator="DataTypeCheck" Type="Integer" ErrorMessage="Pass percentage must be a number." Display="Dynamic" /></p>
         <p>Certificate image: <asp:Label ID="lblImage" runat="server" /></p>
         <p><asp:CheckBox ID="cbImage" runat="server" AutoPostBack="true" Text="New certificate image" /></p>
         <p>New image (.bmp): <asp:FileUpload ID="fuCert" runat="server" Enabled="false" />

@@ -100,10 +100,10 @@ Public Class EditQuiz
         iLength = fuCert.PostedFile.ContentLength
         sCerts = Server.MapPath("../images")
         Try
-            fuCert.PostedFile.SaveAs(sCerts & "\" & System.IO.Path.GetFileName(sName.ToString()))
+            If LCase(Right(sName, 4)) = ".bmp" Then fuCert.PostedFile.SaveAs(sCerts & "\" & System.IO.Path.GetFileName(sName.ToString()))
             bUpload = True
             If bUpload = True Then
-                xtension = Right(sName, 4)
+                xtension = LCase(Right(sName, 4))
                 nName = System.IO.Path.GetFileName(sName.ToString())
                 Select Case xtension
                     Case ".bmp"

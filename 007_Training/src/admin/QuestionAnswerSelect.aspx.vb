@@ -52,6 +52,7 @@ Partial Class QuestionAnswerSelect
     End Sub
 
     Private Sub btnContinue_Click(sender As Object, e As EventArgs) Handles btnContinue.Click
+        lblMsg.Text = String.Empty
         AddQuizQuestion()
         ' Fields are cleared even after a failed insert or a rejected order, so the entry must be
         ' typed again.

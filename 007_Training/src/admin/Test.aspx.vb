@@ -79,6 +79,8 @@ Public Class tester
 
         'Save the image to the /certs dir
         image.Save(Server.MapPath("/certs/" & imgName), System.Drawing.Imaging.ImageFormat.Jpeg)
+        gr.Dispose()
+        image.Dispose()
 
         'Output the location link of the new image (with target to open in new window)
         Response.Write("View the generated image <a target=""_blank"" href=""/certs/" & imgName & """>here</a>")
