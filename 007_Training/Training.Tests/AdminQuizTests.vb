@@ -126,7 +126,7 @@ Public Class AdminQuizTests
 
     <Fact>
     Public Sub QuestionWithImagesIsAddedEditedAndDeleted()
-        Dim q = "Which way " & tag & "?", img = "i" & tag & ".png"
+        Dim q = "Which way " & tag & "?", img = "i" & tag & ".JPEG"
         b.Get("/admin/AddNewQuestion.aspx")
         b.PostBack("cbImages", "", F("cbImages", "on"))
         b.Post(F("tbQuestion", q, "ddlPlacement", 1, "btnAdd", "Add Question"), Up("fuImage", img, "fuThumb", img))
