@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using Training.Domain;
 using Xunit;
 
@@ -33,7 +34,7 @@ namespace Training.Presentation.Tests
         [Fact]
         public void ShownBirthdateReadsBackInAMonthFirstCulture()
         {
-            System.Globalization.CultureInfo.CurrentCulture = new System.Globalization.CultureInfo("en-US");
+            CultureInfo.CurrentCulture = new CultureInfo("en-US");
             var person = new Person { Birthdate = new DateTime(1991, 1, 13) };
             person.RefreshValue(3, person.GetValueFieldToEdit(3));
             Assert.Equal(new DateTime(1991, 1, 13), person.Birthdate);

@@ -1,4 +1,4 @@
-' The site as a browser meets it: sign in, the login page's refusal, anonymous requests, log out.
+' The site as a browser meets it: sign in, the login page's refusal, anonymous requests, log out, the privacy header.
 <Collection("site")>
 Public Class SiteTests
 
