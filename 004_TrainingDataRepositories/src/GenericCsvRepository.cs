@@ -10,18 +10,17 @@ namespace Training.Data.Repositories
 {
     public abstract class GenericCsvRepository<T> : IGenericRepository<T> where T : Entity
     {
-        protected abstract string GetString(T t);
+        protected abstract string GetString(T entity);
 
-        protected abstract T GetEntity(string l);
+        protected abstract T GetEntity(string line);
 
         private string CsvData
         {
             get
             {
-                var type = typeof (T);
                 // The setting key is the entity type name plus ".CsvData", so Person reads
                 // "Person.CsvData".
-                return ConfigurationManager.AppSettings[type.Name + ".CsvData"];
+                return ConfigurationManager.AppSettings[typeof(T).Name + ".CsvData"];
             }
         }
         
