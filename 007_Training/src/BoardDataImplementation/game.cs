@@ -2,7 +2,7 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 
-namespace BoardData_implementation______
+namespace BoardDataImplementation
 {
 	/// <summary>
 	/// Enumerates one pawn's moves. Set x (column) and y (row) and board before enumerating. Yield
