@@ -34,9 +34,9 @@ namespace Training.Domain
         /// <summary>
         /// Vat (0) is not editable here and throws, as does any int outside 1..4.
         /// </summary>
-        public string GetValueFieldToEdit(int _ret)
+        public string GetValueFieldToEdit(int fieldIndex)
         {
-            switch ((Fields)_ret)
+            switch ((Fields)fieldIndex)
             {
                 case Fields.Name:
                     return Name;
@@ -55,9 +55,9 @@ namespace Training.Domain
         /// <summary>
         /// Indexes must match GetValueFieldToEdit; the same values throw.
         /// </summary>
-        public string GetLabelFieldToEdit(int _ret)
+        public string GetLabelFieldToEdit(int fieldIndex)
         {
-            switch ((Fields)_ret)
+            switch ((Fields)fieldIndex)
             {
                 case Fields.Name:
                     return "Name";
@@ -76,9 +76,9 @@ namespace Training.Domain
         /// Parse failures throw FormatException and leave the field unchanged; the index rules
         /// match the getters.
         /// </summary>
-        public void RefreshValue(int indexEnumFiled, string newValue)
+        public void RefreshValue(int fieldIndex, string newValue)
         {
-            switch ((Fields)indexEnumFiled)
+            switch ((Fields)fieldIndex)
             {
                 case Fields.Name:
                     this.Name = newValue;

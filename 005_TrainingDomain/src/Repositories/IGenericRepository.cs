@@ -10,7 +10,7 @@ namespace Training.Domain.Repositories
     {
         IEnumerable<T> GetAll();
 
-        T Save(T person);
+        T Save(T entity);
 
         void Remove(Guid id);
     }
