@@ -1974,7 +1974,7 @@ Public Class Common
 
     End Function
 
-    Public Shared Function GetQuizQuestiionAnswersByQID(ByVal qsd As Integer, ByVal qid As Integer) As DataTable
+    Public Shared Function GetQuizQuestionAnswersByQID(ByVal qsd As Integer, ByVal qid As Integer) As DataTable
 
         Dim dtqas As New DataTable
 

@@ -102,7 +102,7 @@ Partial Public Class Quiz
         'automatically generates radio buttons for button list
         Dim rad As New RadioButtonList
         rad.ID = CStr(qsd)
-        rad.DataSource = GetQuizQuestiionAnswersByQID(qsd, qid)
+        rad.DataSource = GetQuizQuestionAnswersByQID(qsd, qid)
         rad.DataValueField = "AnswerID"
         rad.DataTextField = "Answer"
         rad.DataBind()
