@@ -3,7 +3,7 @@ using System;
 namespace Training.Presentation
 {
     /// <summary>
-    /// Each menu prints its options, then waits in CheckIfItemExits until the typed number is a
+    /// Each menu prints its options, then waits in CheckIfItemExists until the typed number is a
     /// value of the matching enum. Callers can therefore cast the result without checking it again.
     /// </summary>
     public static class Menu
@@ -16,7 +16,7 @@ namespace Training.Presentation
             Console.WriteLine($"2- Create Person");
             Console.WriteLine($"0- Exit");
 
-            return (StartMenuEnum)CheckIfItemExits(typeof(StartMenuEnum),
+            return (StartMenuEnum)CheckIfItemExists(typeof(StartMenuEnum),
                 Validation.ValidateReadLineInteger());
         }
 
@@ -26,7 +26,7 @@ namespace Training.Presentation
             Console.WriteLine($"1- List All Persons");
             Console.WriteLine($"9- Reboot Application");
 
-            return (ListMenuEnum)CheckIfItemExits(typeof(ListMenuEnum),
+            return (ListMenuEnum)CheckIfItemExists(typeof(ListMenuEnum),
                     Validation.ValidateReadLineInteger());
         }
 
@@ -42,7 +42,7 @@ namespace Training.Presentation
             Console.WriteLine($"0- Exit");
             Console.WriteLine($"Select a row to make actions. Write Number and push Enter Key");
 
-            return (EditItemMenu)CheckIfItemExits(typeof(EditItemMenu),
+            return (EditItemMenu)CheckIfItemExists(typeof(EditItemMenu),
                     Validation.ValidateReadLineInteger());
         }
 
@@ -51,12 +51,12 @@ namespace Training.Presentation
         /// three enums here. An undefined number prints a hint and reads again, recursing once for
         /// each bad entry.
         /// </summary>
-        private static int CheckIfItemExits(Type typeOfMenu, int itemId)
+        private static int CheckIfItemExists(Type typeOfMenu, int itemId)
         {
             if (!Enum.IsDefined(typeOfMenu, itemId))
             {
                 Console.WriteLine("Enter right menu idetifier");
-                return CheckIfItemExits(typeOfMenu,
+                return CheckIfItemExists(typeOfMenu,
                     Validation.ValidateReadLineInteger());
             }
 

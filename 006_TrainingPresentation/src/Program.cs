@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using Training.Domain;
-using TrainingApplication;
 using Training.Application.Services;
 
 namespace Training.Presentation
@@ -62,13 +61,13 @@ namespace Training.Presentation
         }
 
         /// <summary>
-        /// indexEnumFiled is 1 to 4 from EditItemMenu. The new text is written into that field and
+        /// fieldIndex is 1 to 4 from EditItemMenu. The new text is written into that field and
         /// saved, then the start menu is shown.
         /// </summary>
-        public static void SaveValue(Person person, int indexEnumFiled, string newValue)
+        public static void SaveValue(Person person, int fieldIndex, string newValue)
         {
            //DoWork
-           person.RefreshValue(indexEnumFiled, newValue);
+           person.RefreshValue(fieldIndex, newValue);
 
            //Save
            personAppService.Save(person);

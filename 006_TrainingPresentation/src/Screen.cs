@@ -36,29 +36,29 @@ namespace Training.Presentation
             Console.Clear();
             for (int i = 0; i < persons.Count(); i++)
             {
-                var c = persons[i];
+                var person = persons[i];
                 Console.WriteLine($"{i}- "
-                                  + $"{c.Vat}, "
-                                  + $"{c.Name} "
-                                  + $"{c.Surname}, "
-                                  + $"{c.Age().ToString("N2")} Years old, "
-                                  + $"{c.Salary} Euros");
+                                  + $"{person.Vat}, "
+                                  + $"{person.Name} "
+                                  + $"{person.Surname}, "
+                                  + $"{person.Age().ToString("N2")} Years old, "
+                                  + $"{person.Salary} Euros");
             }
 
             Console.WriteLine("Select number row to make actions");
-            return ValidateIfIdentifierExits(persons.Count(), Validation.ValidateReadLineInteger());
+            return ValidateIfIdentifierExists(persons.Count(), Validation.ValidateReadLineInteger());
         }
 
         /// <summary>
         /// Accepts 0 through numberOfItems inclusive. With 3 items, 3 is accepted too, and the
         /// caller treats it as going back to the start menu.
         /// </summary>
-        private static int ValidateIfIdentifierExits(int numberOfItems, int selection)
+        private static int ValidateIfIdentifierExists(int numberOfItems, int selection)
         {
             if (!(selection <= numberOfItems && selection >= 0))
             {
                 Console.WriteLine("Enter an existing item");
-                return ValidateIfIdentifierExits(numberOfItems, Validation.ValidateReadLineInteger());
+                return ValidateIfIdentifierExists(numberOfItems, Validation.ValidateReadLineInteger());
             }
 
             return selection;
@@ -85,11 +85,11 @@ namespace Training.Presentation
             }
         }
 
-        private static void EditField(Person person, int indexEnumFiled)
+        private static void EditField(Person person, int fieldIndex)
         {
             Console.WriteLine($"Person VAT: {person.Vat}");
-            var label = person.GetLabelFieldToEdit(indexEnumFiled);
-            var oldValue = person.GetValueFieldToEdit(indexEnumFiled);
+            var label = person.GetLabelFieldToEdit(fieldIndex);
+            var oldValue = person.GetValueFieldToEdit(fieldIndex);
             Console.WriteLine($"Edit {label}, OldValue {oldValue}");
             Console.WriteLine();
             Console.WriteLine($"Enter the new value. Respect the format");
@@ -98,7 +98,7 @@ namespace Training.Presentation
             // Person.RefreshValue.
             var newValue = Console.ReadLine();
 
-            Program.SaveValue(person, indexEnumFiled, newValue);
+            Program.SaveValue(person, fieldIndex, newValue);
         }
 
         /// <summary>

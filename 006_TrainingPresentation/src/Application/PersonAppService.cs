@@ -4,11 +4,6 @@ using Training.Data.Repositories;
 using Training.Domain;
 using Training.Domain.Repositories;
 
-// Program.cs imports this namespace too; nothing in it is called.
-namespace TrainingApplication
-{
-}
-
 namespace Training.Application.Services
 {
     public interface IPersonAppService
