@@ -72,7 +72,7 @@ Public Class AccountRequestReview
         Dim errorCheck As Integer
         Dim u As MembershipUser
         Dim newKey As String
-        errorString = Common.AddGroupLogin(Me.tbLogin.Text, CStr(Me.tbPass.Text), tbEmail.Text)  'Add user to membership and create stored procedure to add to user table and create Login entry in Members table
+        errorString = Common.AddGroupLogin(Me.tbLogin.Text, Me.tbPass.Text, tbEmail.Text)  'Add user to membership and create stored procedure to add to user table and create Login entry in Members table
         If Membership.GetUser(tbLogin.Text) Is Nothing Then Return errorString
         Roles.AddUserToRole(tbLogin.Text, "user")   'Add user to a root level role
         u = Membership.GetUser(tbLogin.Text)

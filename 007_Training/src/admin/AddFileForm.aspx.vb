@@ -37,19 +37,19 @@ Public Class AddFileForm
                     Exit Sub
             End Select
 
-            If System.IO.File.Exists(fpt & "\" & System.IO.Path.GetFileName(inm.ToString)) Then
+            If System.IO.File.Exists(fpt & "\" & System.IO.Path.GetFileName(inm)) Then
                 lblReturn.Text = "A file with this name already exists. Upload aborted."
                 Exit Sub
             End If
             'Here we try to upload the file to the server filepath
-            FileUpload1.PostedFile.SaveAs(fpt & "\" & System.IO.Path.GetFileName(inm.ToString))
+            FileUpload1.PostedFile.SaveAs(fpt & "\" & System.IO.Path.GetFileName(inm))
 
             'if upload is a success change the variable to true
             fup = True
 
             'if the above command for upload IS successful
             If fup = True Then
-                fn = System.IO.Path.GetFileName(inm.ToString)
+                fn = System.IO.Path.GetFileName(inm)
                 vid = Common.AddNewVideo(tbCname.Text)
 
                 If Common.AddVideoFile(vid, tbDesc.Text, ft, fn) = 0 Then

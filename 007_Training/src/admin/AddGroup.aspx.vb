@@ -104,7 +104,7 @@ Public Class AddGroup
         Dim flen As String = Me.fuLogo.PostedFile.ContentLength
         Dim location As String = Server.MapPath("../images/logos")
         Dim retFile As String
-        Dim ext As String = Path.GetExtension(Path.GetFileName(fname.ToString))
+        Dim ext As String = Path.GetExtension(Path.GetFileName(fname))
 
         Try
             If Not IsImageExtension(ext) Then

@@ -45,7 +45,7 @@ Public Class AddNewQuestion
         Try
             'Set file extension
             strFileExt = LCase(Path.GetExtension(strFileName))
-            strImgName = Path.GetFileName(strFileName.ToString())
+            strImgName = Path.GetFileName(strFileName)
 
             Select Case strFileExt
                 Case ".gif"
@@ -88,7 +88,7 @@ Public Class AddNewQuestion
 
         Try
             strFileExt = LCase(Path.GetExtension(strFileName))
-            strImgName = Path.GetFileName(strFileName.ToString())
+            strImgName = Path.GetFileName(strFileName)
             Select Case strFileExt
                 Case ".gif"
                     strFileExt = ".gif"

@@ -16,7 +16,7 @@ Public Class AddQuiz
         Dim uploadFolder As String = Server.MapPath("../images")
 
         Try
-            Dim fFileName = System.IO.Path.GetFileName(fn.ToString)
+            Dim fFileName = System.IO.Path.GetFileName(fn)
             Dim fileExt As String = LCase(Microsoft.VisualBasic.Right(fFileName, 4))
 
             Select Case fileExt
