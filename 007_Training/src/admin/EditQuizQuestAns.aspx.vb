@@ -32,8 +32,7 @@ Public Class EditQuizQuestAns
     End Sub
 
     Public Function DeleteLink(ByVal anid As Integer) As String
-        Dim dlink = "<a href=""EditQuizQuestAns.aspx?aid=" & anid & """>delete</a>"
-        Return dlink
+        Return "<a href=""EditQuizQuestAns.aspx?aid=" & anid & """>delete</a>"
     End Function
 
     Private Sub DeleteAnswer(ByVal aid As Integer)

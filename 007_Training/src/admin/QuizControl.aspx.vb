@@ -21,8 +21,7 @@ Partial Class QuizControl
     Public Function EditLink(ByVal qid As Integer, ByVal qnm As String) As String
         Dim cleanedName As String = CleanName(qnm)
         ' &amp; is the escaped separator because this string is written into an href attribute.
-        Dim editStr As String = "<a href=""AddEditQuizQuestions.aspx?qid=" & qid & "&amp;qnm=" & System.Web.HttpUtility.UrlEncode(cleanedName) & """>add/edit</a>"
-        Return editStr
+        Return "<a href=""AddEditQuizQuestions.aspx?qid=" & qid & "&amp;qnm=" & System.Web.HttpUtility.UrlEncode(cleanedName) & """>add/edit</a>"
     End Function
 End Class
 End Namespace
