@@ -128,9 +128,7 @@ Public Class Common
 
         Dim refs() As String = Split(url, "/")
 
-        Dim ref As Array = refs
-
-        If ref(0) = "yourdomain.com" Then
+        If refs(0) = "yourdomain.com" Then
             Return True
         Else
             Return False

@@ -51,7 +51,6 @@ Public Class Training
     Public Function ModuleQuizzes(ByVal mdid As Integer) As String
         Dim dt As DataTable = Common.GetModuleQuizzes(mdid)
         Dim iQuizData As String = String.Empty
-        Dim strQuizData As String
         For Each dr As DataRow In dt.Rows
             If Common.CheckCompletedQuizForUser(Session("uid"), CInt(dr("QuizID"))) Then 'if quiz completed, then show print link
                 If Common.CheckUserQuizPassing(Session("uid"), CInt(dr("QuizID"))) Then 'if student passed quiz, then allow print
@@ -73,19 +72,16 @@ Public Class Training
                 "<br />"
             End If
         Next
-        strQuizData = iQuizData
-        Return strQuizData
+        Return iQuizData
     End Function
 
     Public Function ModuleVideos(ByVal mdid As Integer) As String
         Dim dt As DataTable = Common.GetModuleVideos(mdid)
         Dim iVideoData As String = String.Empty
-        Dim strVideoData As String
         For Each dr As DataRow In dt.Rows
             iVideoData &= VideoFiles(CInt(dr("VideoID")))
         Next
-        strVideoData = iVideoData
-        Return strVideoData
+        Return iVideoData
     End Function
 
     Public Function VideoFiles(ByVal vid As Integer) As String
