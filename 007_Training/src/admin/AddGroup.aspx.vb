@@ -67,14 +67,14 @@ Public Class AddGroup
 
         Dim dbResponse As Integer
         Dim mu As System.Web.Security.MembershipUser = System.Web.Security.Membership.GetUser(tbLogin.Text)
-        Dim everStr As String = mu.ProviderUserKey.ToString
+        Dim muid As String = mu.ProviderUserKey.ToString
 
-        dbResponse = Common.AddGroupAccount(tbGroup.Text, everStr, logoFile)
+        dbResponse = Common.AddGroupAccount(tbGroup.Text, muid, logoFile)
         If dbResponse > 0 Then
             strResponse = strResponse + " Error adding GroupName. Error has been logged."
         Else
             'if everything is good lets set them up with the Administrator Pre-registration module
-            Dim gid As Integer = Common.GetGroupIDByMembershipID(everStr)
+            Dim gid As Integer = Common.GetGroupIDByMembershipID(muid)
             If Common.AddGroupModule(gid, 1) > 0 Then
                 Common.log.Error("ERROR * Adding Initial Group Module Failed for GroupID: " + CStr(gid))
             End If
