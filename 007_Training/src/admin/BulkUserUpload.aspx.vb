@@ -32,9 +32,9 @@ Public Class BulkUserUpload
         Dim fname As String = fuMain.PostedFile.FileName
         Dim UploadPath As String = Server.MapPath("csvs")
         Try
-            fuMain.PostedFile.SaveAs(UploadPath & "\" & System.IO.Path.GetFileName(fname.ToString).Replace("]", "_"))
+            fuMain.PostedFile.SaveAs(UploadPath & "\" & System.IO.Path.GetFileName(fname).Replace("]", "_"))
             Success = True
-            ftprcs = System.IO.Path.GetFileName(fname.ToString).Replace("]", "_")
+            ftprcs = System.IO.Path.GetFileName(fname).Replace("]", "_")
         Catch ex As Exception
             Success = False
             Throw ex

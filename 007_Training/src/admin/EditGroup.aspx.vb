@@ -246,7 +246,7 @@ Public Class EditGroup
         Dim contentLength As String = fuLogo.PostedFile.ContentLength
         Dim strPath As String = Server.MapPath("../images/logos")  'setting up our file path as variable
 
-        If Not IsImageFileName(Path.GetFileName(fileName.ToString)) Then
+        If Not IsImageFileName(Path.GetFileName(fileName)) Then
 
             Return (String.Empty)
 
@@ -254,13 +254,13 @@ Public Class EditGroup
 
         Try
 
-            fuLogo.PostedFile.SaveAs(strPath & "\" & Path.GetFileName(fileName.ToString))
+            fuLogo.PostedFile.SaveAs(strPath & "\" & Path.GetFileName(fileName))
 
             uploadStatus = True
 
             If uploadStatus = True Then
 
-                Return (Path.GetFileName(fileName.ToString))        'return just the file name for the DB insert
+                Return (Path.GetFileName(fileName))        'return just the file name for the DB insert
 
             Else
 

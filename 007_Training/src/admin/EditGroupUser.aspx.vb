@@ -136,7 +136,7 @@ Public Class EditGroupUser
                 SendEmail(tbLEmail.Text, "Training Request Response",
                           "Your request for a new password has been accepted. Your new password is: " + tbPass.Text)
             Else
-                SendEmail(mUser.Email.ToString(), "Training Request Response",
+                SendEmail(mUser.Email, "Training Request Response",
                           "Your request for a new password has been accepted. Your new password is: " + tbPass.Text)
             End If
         End If

@@ -75,7 +75,7 @@ Public Class EditQuestion
         Dim sFullPath As String = Server.MapPath("../images/quizzes/full")
 
         Try
-            fName = Path.GetFileName(sFullName.ToString)
+            fName = Path.GetFileName(sFullName)
             fExt = LCase(Path.GetExtension(fName))
             Select Case fExt
                 Case ".gif"
@@ -115,7 +115,7 @@ Public Class EditQuestion
         Dim sFullPath As String = Server.MapPath("../images/quizzes/thumb")
 
         Try
-            fName = Path.GetFileName(sFullName.ToString)
+            fName = Path.GetFileName(sFullName)
             fExt = LCase(Path.GetExtension(fName))
 
             Select Case fExt

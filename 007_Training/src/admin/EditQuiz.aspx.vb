@@ -100,11 +100,11 @@ Public Class EditQuiz
         iLength = fuCert.PostedFile.ContentLength
         sCerts = Server.MapPath("../images")
         Try
-            If LCase(Right(sName, 4)) = ".bmp" Then fuCert.PostedFile.SaveAs(sCerts & "\" & System.IO.Path.GetFileName(sName.ToString()))
+            If LCase(Right(sName, 4)) = ".bmp" Then fuCert.PostedFile.SaveAs(sCerts & "\" & System.IO.Path.GetFileName(sName))
             bUpload = True
             If bUpload = True Then
                 xtension = LCase(Right(sName, 4))
-                nName = System.IO.Path.GetFileName(sName.ToString())
+                nName = System.IO.Path.GetFileName(sName)
                 Select Case xtension
                     Case ".bmp"
                         xtension = ".bmp"
