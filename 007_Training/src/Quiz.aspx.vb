@@ -68,7 +68,7 @@ Partial Public Class Quiz
             nid = CInt(drow("QuestionID"))
             Dim rbl As RadioButtonList = rptQuestions.FindControl(CStr(nid))
             ' Stops at the first unanswered question and names only that one.
-            If Len(rbl.SelectedValue.ToString()) = 0 Then
+            If Len(rbl.SelectedValue) = 0 Then
                 lblResult.Text = "All Questions MUST be answered. <br />Question Missed: " & GetQuestionTextByQuestionID(nid)
                 submitted = False 'flags result to false so do not parse input below
                 Exit Sub
@@ -82,7 +82,7 @@ Partial Public Class Quiz
                 nid = CInt(drow("QuestionID"))
                 Dim rbl As RadioButtonList = rptQuestions.FindControl(CStr(nid))
                 ' The selected value is the AnswerID bound in CreateQuestionRBL.
-                InsertUserQuizQuestionResponse(CInt(Session("uid")), qid, nid, CInt(rbl.SelectedValue.ToString()), CheckUserQuestionResponse(nid, CInt(rbl.SelectedValue.ToString())))
+                InsertUserQuizQuestionResponse(CInt(Session("uid")), qid, nid, CInt(rbl.SelectedValue), CheckUserQuestionResponse(nid, CInt(rbl.SelectedValue)))
             Next
             ' Passing is checked only after all responses are inserted, so the result reflects
             ' this attempt.

@@ -20,7 +20,7 @@ Public Class Training
             If Not CInt(Session("gid")) = 1 Then
                 gname = Session("gname") 'get group name for user
             Else
-                gname = usr.UserName.ToString() 'get user name back
+                gname = usr.UserName 'get user name back
             End If
 
             'check to see if session contains logo, if yes then display it
