@@ -50,7 +50,7 @@ Public Class BulkUserUpload
 
         Dim path As String
         Dim filename As String
-        Dim DataSet As New DataTable
+        Dim dt As New DataTable
 
         path = Server.MapPath("csvs")
         filename = ftprcs
@@ -64,9 +64,9 @@ Public Class BulkUserUpload
         MyConnection = New System.Data.Odbc.OdbcConnection(ConnectionString)
 
         MyCommand = New System.Data.Odbc.OdbcDataAdapter("select * from [" & filename & "]", MyConnection)
-        MyCommand.Fill(DataSet)
+        MyCommand.Fill(dt)
 
-        Return DataSet
+        Return dt
 
     End Function
 
