@@ -2329,7 +2329,7 @@ Public Class Common
 
         Dim objColor As System.Drawing.Color
         Dim objColorBrushWhite As New System.Drawing.SolidBrush(objColor)
-        Dim objColorBrushBlack As New System.Drawing.SolidBrush(System.Drawing.Color.Red)
+        Dim objColorBrushRed As New System.Drawing.SolidBrush(System.Drawing.Color.Red)
         Dim objFont1 As New System.Drawing.Font(sFontFamily, 36)
         Dim objPoint1 As New System.Drawing.PointF(600, 490)
         Dim compdatestr As String = FormatDateTime(compdate, DateFormat.ShortDate)
@@ -2346,7 +2346,7 @@ Public Class Common
         Dim sf As New StringFormat
         sf.Alignment = StringAlignment.Center
 
-        objGraphicImage.DrawString(line1Text, objFont1, objColorBrushBlack, objPoint1, sf)
+        objGraphicImage.DrawString(line1Text, objFont1, objColorBrushRed, objPoint1, sf)
         objGraphicImage.DrawString(compdatestr, objFont2, objColorBrushText, objPoint2)
 
         'Need to make file name unique so that one user can not access another users earned certificate

@@ -31,9 +31,9 @@ Public Class CreateUserAccount
         Roles.AddUserToRole(tbLogin.Text, "user")
         'get the new login's provider key
         Dim user As MembershipUser = Membership.GetUser(tbLogin.Text)
-        Dim cookie As String = user.ProviderUserKey.ToString
+        Dim muid As String = user.ProviderUserKey.ToString
         Dim status As Integer
-        status = Common.AddGroupUser(cookie, tbFname.Text, tbLname.Text, gid, tbComp.Text, tbAdr.Text, tbCity.Text, ddlState.SelectedValue, tbZip.Text, tbPhone.Text, tbEmail.Text, tbSiteCode.Text, 1)
+        status = Common.AddGroupUser(muid, tbFname.Text, tbLname.Text, gid, tbComp.Text, tbAdr.Text, tbCity.Text, ddlState.SelectedValue, tbZip.Text, tbPhone.Text, tbEmail.Text, tbSiteCode.Text, 1)
         If status > 0 Then
             msg = msg & " Error adding User. Error has been logged."
         Else
