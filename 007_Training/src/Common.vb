@@ -27,7 +27,7 @@ Public Class Common
 
 
     'Log4Net Logging Method
-    'Parameter logType is a string variable that specifies what tpye of log it is... ie error, warning, info
+    'Parameter logType is a string variable that specifies what type of log it is... ie error, warning, info
     'Parameter msg is a string variable that holds the message you want to display at the error, warning, info level.
     Sub Logger(ByVal logType As String, ByVal msg As String)
 
